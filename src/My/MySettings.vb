@@ -1,0 +1,53 @@
+Option Strict On
+Option Explicit On
+
+
+Namespace My
+	
+	<Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "11.0.0.0"),  _
+	 Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+	Partial Friend NotInheritable Class MySettings
+		Inherits Global.System.Configuration.ApplicationSettingsBase
+		
+		''' <summary>
+		''' Synchronized wraps the instance so that access to the settings is thread-safe across
+		''' callers.
+		''' </summary>
+		Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings()),MySettings)
+		
+#Region "My.Settings Auto-Save Functionality"
+#If _MyType = "WindowsForms" Then
+    Private Shared addedHandler As Boolean
+
+    Private Shared addedHandlerLockObject As New Object
+
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+    Private Shared Sub AutoSaveSettings(sender As Global.System.Object, e As Global.System.EventArgs)
+        ' Settings are saved at shutdown only when the application's save-on-exit option is set.
+        If My.Application.SaveMySettingsOnExit Then
+            My.Settings.Save()
+        End If
+    End Sub
+#End If
+#End Region
+		
+		Public Shared ReadOnly Property [Default]() As MySettings
+			Get
+				
+#If _MyType = "WindowsForms" Then
+               ' Checked both outside and inside the lock, so the Shutdown handler is attached
+               ' exactly once and later accesses skip locking.
+               If Not addedHandler Then
+                    SyncLock addedHandlerLockObject
+                        If Not addedHandler Then
+                            AddHandler My.Application.Shutdown, AddressOf AutoSaveSettings
+                            addedHandler = True
+                        End If
+                    End SyncLock
+                End If
+#End If
+				Return defaultInstance
+			End Get
+		End Property
+	End Class
+End Namespace
