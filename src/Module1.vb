@@ -26,7 +26,7 @@ Module Module1
 		' Matches four dot-separated groups of one to three digits each, with no check that a
 		' group is at most 255.
 		Dim ERp As String = "(\d{1,3})\.(\d{1,3})\.(\d{1,3})\.(\d{1,3})"
-		Dim MT As Text.RegularExpressions.Match = si.REinstr(1, Tx, ERp)
+		Dim MT As clString.strInstr = si.REinstr(1, Tx, ERp)
 		Return MT.Value
 
 	End Function

@@ -338,7 +338,7 @@ Public Class fmNiftyDDNS
     End Sub
 
     '右下のタスクトレイアイコンをダブルクリック
-    Private Sub NotifyIcon1_DoubleClick1(sender As Object, e As EventArgs)
+    Private Sub NotifyIcon1_DoubleClick1(sender As Object, e As EventArgs) Handles NotifyIcon1.DoubleClick
         Me.WindowState = FormWindowState.Normal
         Me.Activate
     End Sub
