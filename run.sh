@@ -31,7 +31,7 @@ case "$1" in
 test)
     dotnet build tests/upIp.Tests.vbproj -nologo -v q
     RUNNER=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
-    xvfb-run -a bash -c "openbox & sleep 1; mono $RUNNER tests/bin/Debug/net48/upIp.Tests.dll -parallel none"
+    xvfb-run -a bash -c "openbox >/dev/null 2>&1 & sleep 1; mono $RUNNER tests/bin/Debug/net48/upIp.Tests.dll -parallel none"
     ;;
 start)
     dotnet build src/upIp.vbproj -nologo -v q

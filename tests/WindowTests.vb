@@ -183,11 +183,11 @@ Public Class WindowTests
 
     <Fact>
     Sub SaveWritesFieldsAndCancelOnlyDisablesButtons()
+        SaveIni(StubSet("127.0.0.1"))
         Dim f = Open()
         f.TbUser.Text = "newuser"
         f.TbPw.Text = "newpass"
         f.TbMailPW.Text = "mailpass"
-        f.TbHost.Text = "127.0.0.1"
         f.ComboBox1.Text = "5"
         f.BtOk.PerformClick()
         Dim ini = File.ReadAllText("ini.xml")
