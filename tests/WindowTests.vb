@@ -81,6 +81,8 @@ Public Class WindowTests
         Assert.Contains("<timer>60</timer>", ini)
         Assert.Equal("Ver 1.02.00", f.LbVer.Text)
         Assert.Equal("60", f.ComboBox1.Text)
+        Open()
+        Assert.Equal(1, Count(Log(), "ini.xml"))
     End Sub
 
     <Fact>
