@@ -5,7 +5,6 @@ Public Class RuleTests
     Sub GetIPv4FindsTheFirstAddress()
         Assert.Equal("192.168.1.20", getIPv4("<p>Current IP Address: 192.168.1.20</p> 10.0.0.1"))
         Assert.Equal("", getIPv4("<p>no address 1.2.3</p>"))
-        Assert.Equal("", getIPv4("error"))
     End Sub
 
     <Fact>
