@@ -140,7 +140,7 @@ Public Class clFileWeb
 
         Try
 
-            Dim SmtpClient As SmtpClient = New SmtpClient()
+            Using SmtpClient As SmtpClient = New SmtpClient()
             With SmtpClient
                 .Host = MSet.Host
                 .Port = MSet.Port
@@ -152,6 +152,7 @@ Public Class clFileWeb
                     .Send(message)
                 End Using
             End With
+            End Using
         Catch ex As Exception
             Return "error"
         End Try

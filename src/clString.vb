@@ -46,8 +46,8 @@ Public Class clString
 
 
     Public Function SkipSpace(ByRef i As Integer, ByRef tx As String) As Integer
-        Do While StrComp(Mid(tx, i, 1), " ", CompareMethod.Text) = 0 Or _
-            Asc(Mid(tx, i, 1)) < 14
+        Do While i <= Len(tx) AndAlso (StrComp(Mid(tx, i, 1), " ", CompareMethod.Text) = 0 Or _
+            Asc(Mid(tx, i, 1)) < 14)
             i = i + 1
         Loop
         Return i

@@ -82,8 +82,9 @@ Public Class fmNiftyDDNS
 
 
         'ユーザー、パスワードが非空白ならチェックを実施
+        ' The handler is called directly: PerformClick does nothing before the window is visible.
         If( (mAppSet.ddnsSet.User<>"") And (mAppSet.ddnsSet.Pw<>"") ) Then
-            BtCheck.PerformClick
+            BtCheck_Click(BtCheck, EventArgs.Empty)
             TimerReset()
         End If
     End Sub
@@ -134,7 +135,7 @@ Public Class fmNiftyDDNS
             LbCheckTime.Text = Format(Now(), "yyyy/MM/dd HH:mm:ss IP確認 変化　") + vbCrLf
             ' IPDNS changes only when an update succeeds. After a failed update, the next check
             ' sees the mismatch again and retries.
-            BtUpdate.PerformClick
+            BtUpdate_Click(BtUpdate, EventArgs.Empty)
         End If
     End Sub
 
@@ -195,10 +196,8 @@ Public Class fmNiftyDDNS
                 End If
             End If
             
-            ' PerformClick does nothing on a disabled button, so OK is enabled first. The save
-            ' also stores IPDNS and any unsaved field edits, and restarts the timer.
-            BtOk.Enabled = True
-            BtOk.PerformClick
+            ' The save also stores IPDNS and any unsaved field edits, and restarts the timer.
+            BtOk_Click(BtOk, EventArgs.Empty)
         End If
     End Sub
 
@@ -325,8 +324,9 @@ Public Class fmNiftyDDNS
     Private Sub TimerReset()
         Timer1.Stop()
         ' Minutes to milliseconds, e.g. 5 gives 300000 and 1440 gives 86400000. A Timer value of 0
-        ' (from Val on non-numeric text) is rejected, because a Windows Forms timer needs an
-        ' interval above zero.
+        ' (from Val on non-numeric text) is rejected and leaves the timer stopped, because a
+        ' Windows Forms timer needs an interval above zero.
+        If mAppSet.ddnsSet.Timer <= 0 Then Exit Sub
         Timer1.Interval = mAppSet.ddnsSet.Timer * 60000
         Timer1.Start() 
     End Sub

@@ -30,6 +30,11 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Sub SkipSpaceStopsAtTheEndOfTheText()
+        Assert.Equal(5, New clString().SkipSpace(3, "ab " & vbTab))
+    End Sub
+
+    <Fact>
     Sub CryptoRoundTrip()
         Dim secret = clCrypto.Encrypt("パスワード pass")
         Assert.NotEqual("パスワード pass", secret)

@@ -125,6 +125,14 @@ Public Class WindowTests
         f.BtCheck.PerformClick()
         Assert.Contains("不変", f.LbCheckTime.Text)
         Assert.Equal(1, Count(Log(), "IP更新成功"))
+
+        ' .NET raises Load before the window is visible, when PerformClick does nothing.
+        SaveIni(StubSet("10.0.0.1"))
+        Dim g As New fmNiftyDDNS()
+        mForms.Add(g)
+        Raise(g, "OnLoad")
+        Assert.Equal(2, Count(Log(), "IP更新成功 127.0.0.1"))
+        Assert.Contains("<ip>127.0.0.1</ip>", File.ReadAllText("ini.xml"))
     End Sub
 
     <Fact>
@@ -209,6 +217,10 @@ Public Class WindowTests
         Assert.False(g.BtOk.Enabled)
         Assert.False(g.BtCancel.Enabled)
         Assert.Equal(ini, File.ReadAllText("ini.xml"))
+
+        g.ComboBox1.SelectedIndex = -1
+        g.BtOk.PerformClick()
+        Assert.False(g.Timer1.Enabled)
     End Sub
 
     <Fact>
