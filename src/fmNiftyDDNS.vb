@@ -11,11 +11,11 @@ Public Class fmNiftyDDNS
     Dim mMailErr As Integer = 0
 
     Private Sub fmNiftyDDNS_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim wCY As New clFileWeb()
+        Dim wFileWeb As New clFileWeb()
 
         'logfile check
         If Not File.Exists(mLogFilePath) Then
-            wCY.Fs(mLogFilePath, "")
+            wFileWeb.Fs(mLogFilePath, "")
         End If
 
         'iniファイルのチェック
@@ -91,23 +91,23 @@ Public Class fmNiftyDDNS
 
     '' IP(login必要なし)の確認
     Private Sub BtCheck_Click(sender As Object, e As EventArgs) Handles BtCheck.Click
-        Dim wCY As New clFileWeb()
+        Dim wFileWeb As New clFileWeb()
 
         Dim wNiftyRe As String = ""
         Dim wDynDnsRe As String = ""
 
         For Each wStr As String In mAppSet.ddnsSet.CheckURL
-            Dim wCY2 As String = wCY.URLread(wStr)
+            Dim wPage As String = wFileWeb.URLread(wStr)
             ' The URL decides the role, and the match ignores case. A later URL of the same kind
             ' overwrites an earlier result. Only the nifty page is saved to file.
             If (InStr( LCase(wStr), "nifty" ) <> 0) Then
-                wCY.Fs(mCheckPageSaveFilePath, wCY2)
-                wNiftyRe = getIPv4(wCY2)
+                wFileWeb.Fs(mCheckPageSaveFilePath, wPage)
+                wNiftyRe = getIPv4(wPage)
                 If (wNiftyRe = "") Then
-                    wNiftyRe = getIPv6(wCY2)
+                    wNiftyRe = getIPv6(wPage)
                 End If
             Else
-                wDynDnsRe = getIPv4(wCY2)
+                wDynDnsRe = getIPv4(wPage)
             End If
         Next
 
@@ -141,36 +141,36 @@ Public Class fmNiftyDDNS
 
     ' IP(loginが必要)の更新
     Private Sub BtUpdate_Click(sender As Object, e As EventArgs) Handles BtUpdate.Click
-        Dim wCY As New clFileWeb()
+        Dim wFileWeb As New clFileWeb()
 
         Dim wUpRe As String
-        Dim wUpRe2 As String = ""
-        wUpRe = wCY.URLread(mAppSet.ddnsSet.UpdateURL, mAppSet.ddnsSet.User, mAppSet.ddnsSet.Pw)
-        wCY.Fs(mUpPageLogPath, wUpRe)
+        Dim wUpIp As String = ""
+        wUpRe = wFileWeb.URLread(mAppSet.ddnsSet.UpdateURL, mAppSet.ddnsSet.User, mAppSet.ddnsSet.Pw)
+        wFileWeb.Fs(mUpPageLogPath, wUpRe)
         ' The IPv4 address is tried first. IPv6 is used only when no IPv4 address is found in the
         ' page.
-        wUpRe2 = getIPv4(wUpRe)
-        If (wUpRe2 = "") Then
-            wUpRe2 = getIPv6(wUpRe)
+        wUpIp = getIPv4(wUpRe)
+        If (wUpIp = "") Then
+            wUpIp = getIPv6(wUpRe)
         End If
 
-        If wUpRe2 = "" Then
+        If wUpIp = "" Then
            'IP更新 失敗
             addLog(mLogFilePath, "IP更新失敗")
             LbUpTime.Text = Format(Now(), "yyyy/MM/dd HH:mm:ss IP更新 失敗")
         Else
             'IP更新成功
-            LbIp.Text = wUpRe2
-            mAppSet.ddnsSet.IPDNS = wUpRe2
-            addLog(mLogFilePath, "IP更新成功 " & wUpRe2)
+            LbIp.Text = wUpIp
+            mAppSet.ddnsSet.IPDNS = wUpIp
+            addLog(mLogFilePath, "IP更新成功 " & wUpIp)
             LbUpTime.Text = Format(Now(), "yyyy/MM/dd HH:mm:ss IP更新 成功 ")
-            LbUpIp.Text = wUpRe2 + " で更新"
+            LbUpIp.Text = wUpIp + " で更新"
 
             ' メール送信
             If( CbMail.Checked  ) Then
 
                 mAppSet.MailSet.Subject = "NiftyIP更新"
-                mAppSet.MailSet.Body = Format(Now(), "yyyy/MM/dd HH:mm:ss IP更新 ") + vbCrLf + "NiftyDDNS IP更新: " + wUpRe2
+                mAppSet.MailSet.Body = Format(Now(), "yyyy/MM/dd HH:mm:ss IP更新 ") + vbCrLf + "NiftyDDNS IP更新: " + wUpIp
                 Dim wRES As String
                 wRES = clFileWeb.SendMail(mAppSet.MailSet)
                 addLog(mLogFilePath, "メール送信: " + wRES)
@@ -248,7 +248,7 @@ Public Class fmNiftyDDNS
         wMailSet.Subject = "テスト"
         wMailSet.Body = "メール送信テスト"
 
-        Dim wCY As New clFileWeb()
+        Dim wFileWeb As New clFileWeb()
         addLog(mLogFilePath, "メール送信テスト:　" & clFileWeb.SendMail(wMailSet))
     End Sub
 
