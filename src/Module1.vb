@@ -1,7 +1,6 @@
 Module Module1
 	Public Function getIPv6(Tx As String) As String
 		Dim ret As String = ""
-		Dim fc As New clFileWeb
 		' Returns host name 
 		Dim strHostName As String = System.Net.Dns.GetHostName()
 		Dim ip As System.Net.IPAddress
@@ -21,7 +20,6 @@ Module Module1
 
 	End Function
 	Public Function getIPv4(Tx As String) As String
-		Dim fc As New clFileWeb
 		Dim si As New clString
 		' Matches four dot-separated groups of one to three digits each, with no check that a
 		' group is at most 255.

@@ -248,7 +248,6 @@ Public Class fmNiftyDDNS
         wMailSet.Subject = "テスト"
         wMailSet.Body = "メール送信テスト"
 
-        Dim wFileWeb As New clFileWeb()
         addLog(mLogFilePath, "メール送信テスト:　" & clFileWeb.SendMail(wMailSet))
     End Sub
 
