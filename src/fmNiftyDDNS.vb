@@ -26,7 +26,7 @@ Public Class fmNiftyDDNS
         End If
 
         'ini読み込み
-        mAppSet = clXML2.LoadIniXMlappSet("ini.xml")
+        mAppSet = clXML2.LoadIniXMlappSet(mIniFilePath)
         ' A missing Version is the sign that the ini file could not be loaded.
         If mAppSet.ddnsSet.Version = Nothing Then
             'iniファイル読み込み失敗
