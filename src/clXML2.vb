@@ -303,8 +303,7 @@ Public Class clXML2
             .CheckURL.Add("http://domain.nifty.com/domain/DdnsIpChangeConfirm.do?DDNS_CHANGE_IP=IP%95%CF%8DX%83y%81%5B%83W%82%D6")
             .CheckURL.Add("http://checkip.dyndns.org/")
             .UpdateURL = "https://domain.nifty.com/cp/ddns/DdnsIpChangeAdd.do?change_type=ip"
-            ' The string is converted to the Integer Timer field.
-            .Timer = "60"
+            .Timer = 60
             .Visible = True
             .UpMailEr = 3
         End With
