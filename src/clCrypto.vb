@@ -12,20 +12,20 @@ Public Class clCrypto
         Dim AesIV As String = "YOUR_AES_IV_16B!"
         Dim AesKey As String = "YOUR_AES_KEY_16!"
 
-        Dim AesManaged As AesCryptoServiceProvider = New AesCryptoServiceProvider()
-        AesManaged.BlockSize = 128
-        AesManaged.KeySize = 128
-        AesManaged.IV = Encoding.UTF8.GetBytes(AesIV)
-        AesManaged.Key = Encoding.UTF8.GetBytes(AesKey)
-        AesManaged.Mode = CipherMode.CBC
-        AesManaged.Padding = PaddingMode.PKCS7
+        Dim AesProvider As AesCryptoServiceProvider = New AesCryptoServiceProvider()
+        AesProvider.BlockSize = 128
+        AesProvider.KeySize = 128
+        AesProvider.IV = Encoding.UTF8.GetBytes(AesIV)
+        AesProvider.Key = Encoding.UTF8.GetBytes(AesKey)
+        AesProvider.Mode = CipherMode.CBC
+        AesProvider.Padding = PaddingMode.PKCS7
 
         Dim result As String
 
         Dim bytePass As Byte() = Encoding.Unicode.GetBytes(text)
 
 
-        Using encryptor As ICryptoTransform = AesManaged.CreateEncryptor()
+        Using encryptor As ICryptoTransform = AesProvider.CreateEncryptor()
             Dim bCrypt As Byte() = encryptor.TransformFinalBlock(bytePass, 0, bytePass.Length)
             result = Convert.ToBase64String(bCrypt)
         End Using
@@ -40,19 +40,19 @@ Public Class clCrypto
         Dim AesIV As String = "YOUR_AES_IV_16B!"
         Dim AesKey As String = "YOUR_AES_KEY_16!"
 
-        Dim AesManaged As AesCryptoServiceProvider = New AesCryptoServiceProvider()
-        AesManaged.BlockSize = 128
-        AesManaged.KeySize = 128
-        AesManaged.IV = Encoding.UTF8.GetBytes(AesIV)
-        AesManaged.Key = Encoding.UTF8.GetBytes(AesKey)
-        AesManaged.Mode = CipherMode.CBC
-        AesManaged.Padding = PaddingMode.PKCS7
+        Dim AesProvider As AesCryptoServiceProvider = New AesCryptoServiceProvider()
+        AesProvider.BlockSize = 128
+        AesProvider.KeySize = 128
+        AesProvider.IV = Encoding.UTF8.GetBytes(AesIV)
+        AesProvider.Key = Encoding.UTF8.GetBytes(AesKey)
+        AesProvider.Mode = CipherMode.CBC
+        AesProvider.Padding = PaddingMode.PKCS7
 
         Dim result As String
 
         Dim btext As Byte() = Convert.FromBase64String(text)
 
-        Using decryptor As ICryptoTransform = AesManaged.CreateDecryptor()
+        Using decryptor As ICryptoTransform = AesProvider.CreateDecryptor()
             Dim bCrypt As Byte() = decryptor.TransformFinalBlock(btext, 0, btext.Length)
             result = Encoding.Unicode.GetString(bCrypt)
         End Using
